@@ -73,6 +73,7 @@ Public Class frmPrincipal
     ''' extracting.
     ''' </summary>
     Private Sub s_extraeTemporales(ByVal p_str_archivoSMR As String, ByVal p_str_subDirDestino As String)
+        p_str_archivoSMR = p_str_archivoSMR.Replace("/", "\")
         Dim l_str_pathSmrDestino As String = p_str_archivoSMR.Substring(0, p_str_archivoSMR.LastIndexOf("\")) & "\Temporal\" & p_str_subDirDestino
         If p_str_subDirDestino = "Rcliente" Then
             Me.a_str_pathRecursosLocales = l_str_pathSmrDestino
@@ -145,6 +146,7 @@ Public Class frmPrincipal
         Dim l_str_archivoLocal As String = ""
 
         For Each l_str_archivo As String In My.Computer.FileSystem.GetFiles(Me.a_str_pathRecursosLocales & "\App_GlobalResources")
+            l_str_archivo = l_str_archivo.Replace("/", "\")
             If l_str_archivo.EndsWith("resx") Then
                 txt_mensaje.Text = "Leyendo Archivo" & l_str_archivo.ToString
                 Me.Refresh()
@@ -468,11 +470,11 @@ Public Class frmPrincipal
         If Not Directory.Exists(l_str_rutaNueva) Then
             Directory.CreateDirectory(l_str_rutaNueva)
         End If
-        l_str_instruccion = New DirectoryInfo("WinRAR.exe").FullName & " a -ep1 """ & l_str_rutaNueva & "\App_GlobalResources.smr"" """ & Me.a_str_pathRecursosDestino & "\App_GlobalResources"
+        l_str_instruccion = New DirectoryInfo("WinRAR.exe").FullName & " a -ep1 """ & l_str_rutaNueva & "\App_GlobalResources.smr"" """ & Me.a_str_pathRecursosDestino & "\App_GlobalResources"""
         Me.s_ejecutarProceso(l_str_instruccion)
-        l_str_instruccion = New DirectoryInfo("WinRAR.exe").FullName & " a  -ep1 """ & l_str_rutaNueva & "\App_GlobalResources.smr"" """ & Me.a_str_pathRecursosDestino & "\images"
+        l_str_instruccion = New DirectoryInfo("WinRAR.exe").FullName & " a  -ep1 """ & l_str_rutaNueva & "\App_GlobalResources.smr"" """ & Me.a_str_pathRecursosDestino & "\images"""
         Me.s_ejecutarProceso(l_str_instruccion)
-        l_str_instruccion = New DirectoryInfo("WinRAR.exe").FullName & " a  -ep1 """ & l_str_rutaNueva & "\App_GlobalResources.smr"" """ & Me.a_str_pathRecursosDestino & "\plantillas"
+        l_str_instruccion = New DirectoryInfo("WinRAR.exe").FullName & " a  -ep1 """ & l_str_rutaNueva & "\App_GlobalResources.smr"" """ & Me.a_str_pathRecursosDestino & "\plantillas"""
         Me.s_ejecutarProceso(l_str_instruccion)
 
     End Sub
@@ -517,16 +519,16 @@ Public Class frmPrincipal
     End Function
 
     ''' <summary>
-    ''' The argument is a full resx value, "path;type;...". Entries that resolve outside the
-    ''' Temporal folder, or outside Rbase when Rbase is set, are only added to the missing list.
-    ''' Everything else is copied in from the working directory or from Rbase when absent. Whatever
+    ''' The argument is a full resx value, "path;type;...". Entries that resolve outside
+    ''' Rcliente, or outside Rbase when Rbase is set, are only added to the missing list.
+    ''' Everything else is copied into Rcliente from the working directory or from Rbase. Whatever
     ''' cannot be found is also listed as missing, which keeps Generate disabled.
     ''' </summary>
     Private Sub f_str_ruta(ByVal p_str_ruta As String)
         Dim p_str_rutaTemporal As String
-        Dim l_str_carpetaBase As String = Me.a_str_pathRecursosLocales.Substring(0, Me.a_str_pathRecursosLocales.LastIndexOf("\"))
-        ' The leading ".." is removed. "..\images\a.jpg;..." becomes "<Temporal>\images\a.jpg",
-        ' because the base here is the parent of Rcliente.
+        Dim l_str_carpetaBase As String = Me.a_str_pathRecursosLocales
+        ' The leading ".." is removed. "..\images\a.jpg;..." becomes "<Rcliente>\images\a.jpg",
+        ' where the listing and Generate read it.
         p_str_rutaTemporal = l_str_carpetaBase & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\"))
         If Not Me.f_bol_dentroDeCarpeta(l_str_carpetaBase, p_str_rutaTemporal) OrElse _
             (Me.a_str_pathRecursosCompletos <> "" AndAlso Not Me.f_bol_dentroDeCarpeta(Me.a_str_pathRecursosCompletos, Me.a_str_pathRecursosCompletos & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\")))) Then
@@ -539,8 +541,8 @@ Public Class frmPrincipal
                 ' backslash. For "..\images\a.jpg", LastIndexOf gives 9, and the stripped
                 ' "\images\a.jpg" cut to 9-2=7 characters gives "\images". The index is taken on
                 ' the whole value, so the type after the ";" must contain no backslash.
-                If Not Directory.Exists(Me.a_str_pathRecursosLocales.Substring(0, Me.a_str_pathRecursosLocales.LastIndexOf("\")) & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\")).Substring(0, p_str_ruta.LastIndexOf("\") - 2)) Then
-                    Directory.CreateDirectory(Me.a_str_pathRecursosLocales.Substring(0, Me.a_str_pathRecursosLocales.LastIndexOf("\")) & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\")).Substring(0, p_str_ruta.LastIndexOf("\") - 2))
+                If Not Directory.Exists(Me.a_str_pathRecursosLocales & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\")).Substring(0, p_str_ruta.LastIndexOf("\") - 2)) Then
+                    Directory.CreateDirectory(Me.a_str_pathRecursosLocales & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\")).Substring(0, p_str_ruta.LastIndexOf("\") - 2))
                 End If
                 File.Copy(p_str_ruta.Split(";")(0), p_str_rutaTemporal)
             End If
@@ -548,10 +550,10 @@ Public Class frmPrincipal
             If Not File.Exists(Me.a_str_pathRecursosLocales & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\"))) Then
                 If File.Exists(Me.a_str_pathRecursosCompletos & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\"))) Then
 
-                    If Not Directory.Exists(Me.a_str_pathRecursosLocales.Substring(0, Me.a_str_pathRecursosLocales.LastIndexOf("\")) & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\")).Substring(0, p_str_ruta.LastIndexOf("\") - 2)) Then
-                        Directory.CreateDirectory(Me.a_str_pathRecursosLocales.Substring(0, Me.a_str_pathRecursosLocales.LastIndexOf("\")) & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\")).Substring(0, p_str_ruta.LastIndexOf("\") - 2))
+                    If Not Directory.Exists(Me.a_str_pathRecursosLocales & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\")).Substring(0, p_str_ruta.LastIndexOf("\") - 2)) Then
+                        Directory.CreateDirectory(Me.a_str_pathRecursosLocales & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\")).Substring(0, p_str_ruta.LastIndexOf("\") - 2))
                     End If
-                    File.Copy(Me.a_str_pathRecursosCompletos & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\")), Me.a_str_pathRecursosLocales.Substring(0, Me.a_str_pathRecursosLocales.LastIndexOf("\")) & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\")))
+                    File.Copy(Me.a_str_pathRecursosCompletos & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\")), Me.a_str_pathRecursosLocales & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\")))
                 Else
                     Me.a_str_archivosFaltantes = Me.a_str_archivosFaltantes & p_str_ruta.Split(";")(0) & vbCrLf
                 End If
@@ -609,6 +611,7 @@ Public Class frmPrincipal
         txt_mensaje.Text = "Leyendo Archivo: " & vbCrLf
 
         For Each l_str_Archivo As String In My.Computer.FileSystem.GetFiles(Me.a_str_pathRecursosLocales & "\App_GlobalResources")
+            l_str_Archivo = l_str_Archivo.Replace("/", "\")
             If l_str_Archivo.EndsWith("resx") Then
                 txt_mensaje.AppendText(vbCrLf & l_str_Archivo.ToString & " " & Now.ToLongTimeString)
                 ' The loop runs on the UI thread, so Refresh is what repaints progress between
@@ -681,6 +684,7 @@ Public Class frmPrincipal
             txt_mensaje.Text = ""
             txt_mensaje.Text = "Leyendo Archivo: " & vbCrLf
             For Each l_str_archivo As String In My.Computer.FileSystem.GetFiles(Me.a_str_pathRecursosLocales & "\App_GlobalResources")
+                l_str_archivo = l_str_archivo.Replace("/", "\")
                 If l_str_archivo.EndsWith("resx") Then
                     txt_mensaje.Text = txt_mensaje.Text & vbCrLf & l_str_archivo.ToString & " " & Now.ToLongTimeString
                     Me.Refresh()
@@ -816,7 +820,7 @@ Public Class frmPrincipal
         Dim l_str_rutaSMR As String = ""
         Try
             l_str_rutaDescarga = New AppSettingsReader().GetValue("smr" & Me.cmb_version.SelectedItem, GetType(System.String))
-            l_str_rutaSMR = Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf("\")) & "\" & "App_GlobalResources.smr"
+            l_str_rutaSMR = Application.ExecutablePath.Replace("/", "\").Substring(0, Application.ExecutablePath.Replace("/", "\").LastIndexOf("\")) & "\" & "App_GlobalResources.smr"
             If File.Exists(l_str_rutaSMR) Then
                 File.Delete(l_str_rutaSMR)
             End If
