@@ -1,8 +1,8 @@
-# Stand-in for the download server of the base packages: serves over HTTP on 127.0.0.1 (port 8765, or
-# the first argument) what App.config's smr1..smr4 point at. At start it builds <version>/App_GlobalResources.smr
+# Stand-in for the download server of the base packages: serves over HTTP on 127.0.0.1:8765
+# what App.config's smr1..smr4 point at. At start it builds <version>/App_GlobalResources.smr
 # for each folder of base/: version 1 from base/1, version 2 from base/1 with base/2's files laid over it.
 # The images that the resx files reference are written blank. Versions 3 and 4 have no package.
-import functools, http.server, os, re, struct, sys, tempfile, zipfile, zlib
+import functools, http.server, os, re, struct, tempfile, zipfile, zlib
 
 def png_en_blanco():
     def bloque(tipo, datos):
@@ -31,6 +31,5 @@ raiz = tempfile.mkdtemp()
 versiones = sorted(os.listdir(base))
 for i, version in enumerate(versiones):
     construir([os.path.join(base, v) for v in versiones[:i + 1]], os.path.join(raiz, version, 'App_GlobalResources.smr'))
-puerto = int(sys.argv[1]) if len(sys.argv) > 1 else 8765
-http.server.ThreadingHTTPServer(('127.0.0.1', puerto),
+http.server.ThreadingHTTPServer(('127.0.0.1', 8765),
     functools.partial(http.server.SimpleHTTPRequestHandler, directory=raiz)).serve_forever()
