@@ -104,8 +104,8 @@ Public Class frmPrincipal
 
         ' The net effect clears the read-only flag on files directly in the destination. Without
         ' it, later overwrites and deletes fail on extracted read-only files.
-        s_ejecutarProceso("Attrib +r """ & l_str_pathSmrDestino & """\*")
-        s_ejecutarProceso("Attrib -r """ & l_str_pathSmrDestino & """\*")
+        s_ejecutarProceso("Attrib +r """ & l_str_pathSmrDestino & "\*""")
+        s_ejecutarProceso("Attrib -r """ & l_str_pathSmrDestino & "\*""")
         Me.txt_archivoRecusosNew.Text = p_str_archivoSMR
 
     End Sub
@@ -483,16 +483,22 @@ Public Class frmPrincipal
 
 #Region "s_ejecutarProceso"
     ''' <summary>
-    ''' Shell waits for the process, so the UI is blocked until it exits. Only a failure to start
-    ''' raises, and the exception text carries the full command line.
+    ''' The program is the text up to the first space. The call waits for the process, so the UI is
+    ''' blocked until it exits. A failure to start raises, and the exception text carries the full
+    ''' command line. A non-zero exit code is added to a_str_mensajeError, so Generate reports it.
     ''' </summary>
     Public Sub s_ejecutarProceso(ByVal p_str_instruccion As String)
         Dim intReturnValue As Integer = 0
         Try
-            intReturnValue = Shell(p_str_instruccion, AppWinStyle.MinimizedNoFocus, True)
+            Dim l_prc_proceso As Process = Process.Start(New ProcessStartInfo(p_str_instruccion.Split(" ")(0), p_str_instruccion.Substring(p_str_instruccion.IndexOf(" ") + 1)) With {.UseShellExecute = False, .WindowStyle = ProcessWindowStyle.Minimized})
+            l_prc_proceso.WaitForExit()
+            intReturnValue = l_prc_proceso.ExitCode
         Catch ex As Exception
             Throw New Exception("Fallo al ejecutar: [[ " & p_str_instruccion & " ]]:" & ex.Message)
         End Try
+        If intReturnValue <> 0 Then
+            Me.a_str_mensajeError = Me.a_str_mensajeError & "Fallo al ejecutar: [[ " & p_str_instruccion & " ]]: " & intReturnValue & vbCrLf
+        End If
     End Sub
 #End Region
 
@@ -664,18 +670,18 @@ Public Class frmPrincipal
     End Sub
 
     ''' <summary>
-    ''' The base package is extracted only while a_str_pathRecursosCompletos is empty. Once set,
-    ''' later calls reuse the existing Rbase folder. An empty client path makes the Substring throw.
+    ''' The base package just downloaded is extracted into the client's Rbase on every call. With
+    ''' no client path chosen nothing is extracted, and the text box asks for the package.
     ''' </summary>
     Public Sub s_generarDiferencias()
         Me.a_str_mensajeError = ""
-        If Me.a_str_pathRecursosCompletos = "" Then
+        If Me.a_str_pathRecursosLocales <> "" Then
             Me.a_str_pathRecursosCompletos = Me.a_str_pathRecursosLocales.Substring(0, Me.a_str_pathRecursosLocales.LastIndexOf("\")) & "\Rbase"
             If Not Directory.Exists(Me.a_str_pathRecursosCompletos) Then
                 Directory.CreateDirectory(Me.a_str_pathRecursosCompletos)
             End If
             Me.s_ejecutarProceso(New DirectoryInfo("WinRAR.exe").FullName & " x -c- -o+ /p123 """ & Me.a_str_pathSMRDescargado & """  """ & Me.a_str_pathRecursosCompletos & """")
-            Me.s_ejecutarProceso("Attrib -r """ & Me.a_str_pathRecursosCompletos & """\*")
+            Me.s_ejecutarProceso("Attrib -r """ & Me.a_str_pathRecursosCompletos & "\*""")
         End If
         If Me.a_str_pathRecursosCompletos <> "" And Me.a_str_pathRecursosLocales <> "" Then
             Me.a_dtt_recursosTexto.Clear()
@@ -867,7 +873,7 @@ Public Class frmPrincipal
         Dim l_fdb_selectorArchivoHtm As New FolderBrowserDialog
         Dim l_bln_archivoNuevo As Boolean = False
         Dim l_str_rutaOrigen As String = ""
-        If e.ColumnIndex = 3 Then
+        If e.ColumnIndex = 3 AndAlso e.RowIndex >= 0 Then
             l_str_rutaOrigen = Me.t_dgv_plantillas.Rows(e.RowIndex).Cells.Item("descripcion").Value.ToString
             l_ofd_selectorImagen.InitialDirectory = Environment.CurrentDirectory
             l_ofd_selectorImagen.Filter = "Plantillas HTM (*.htm)|*.htm"
@@ -888,7 +894,7 @@ Public Class frmPrincipal
         Dim l_bln_archivoNuevo As Boolean = False
         Dim l_fdb_selectorArchivoImagen As New FolderBrowserDialog
         Dim l_str_rutaDescripcion As String
-        If e.ColumnIndex = 3 Then
+        If e.ColumnIndex = 3 AndAlso e.RowIndex >= 0 Then
             l_str_rutaDescripcion = Me.t_dgv_imagenes.Rows(e.RowIndex).Cells.Item("descripcion").Value.ToString
             If l_str_rutaDescripcion.Contains("login") Then
                 Dim l_ofd_selectorImagen As New OpenFileDialog
@@ -1003,7 +1009,7 @@ Public Class frmPrincipal
             l_int_widthTotalColumns += Me.grd_res.Columns.Item(l_sh_columna).Width
         Next
         If l_int_widthTotalColumns > Me.t_tbp_recursos.Width Then
-            e.Column.Width = (l_int_widthTotalColumns - Me.t_tbp_recursos.Width)
+            e.Column.Width = Math.Max(e.Column.MinimumWidth, e.Column.Width - (l_int_widthTotalColumns - Me.t_tbp_recursos.Width))
         End If
 
     End Sub

@@ -83,6 +83,20 @@ Public Class Reglas
     End Sub
 
     <Fact>
+    Public Sub Generar_SiElCompiladorFallaLoDiceEnVezDeCompletado()
+        Dim l_str_carpeta As String = Ventana.NuevaCarpeta()
+        File.Copy(Path.Combine(Ventana.Stubs, "WinRAR.exe"), Path.Combine(l_str_carpeta, "WinRAR.exe"))
+        ' A compiler that exits with an error.
+        File.Copy("/bin/false", Path.Combine(l_str_carpeta, "aspnet_compiler.exe"))
+        Using v As New Ventana(New DirectoryInfo(l_str_carpeta))
+            v.Listar(Ventana.CrearPaquete(1))
+            v.Generar("lbl_salir", "Salir")
+            Assert.StartsWith("Fallo al ejecutar: [[ " & Path.Combine(l_str_carpeta, "aspnet_compiler.exe"), v.Control(Of TextBox)("txt_mensaje").Text)
+            Assert.Equal({"Open", "¿Está seguro de iniciar la operación?"}, v.Mensajes)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Rutas_LaQueSaleDeLaCarpetaSeRechazaYQuedaComoFaltante()
         Dim l_str_htm As String = Ventana.NuevoArchivo("fuera.htm", "<p>Fuera</p>")
         Using v As New Ventana()

@@ -23,6 +23,10 @@ Public Class Trabajos
             Assert.Equal({"bienvenida|True"}, v.Filas("t_dgv_plantillas", "recurso", "existe"))
             Assert.True(v.Control(Of Button)("btn_generarCompilado").Enabled)
             Assert.Equal({"Open"}, v.Mensajes)
+            ' A text column widened past the tab gives back what overflows.
+            Dim l_dgv_textos As DataGridView = v.Control(Of DataGridView)("grd_res")
+            l_dgv_textos.Columns("valor").Width += v.Control(Of TabPage)("t_tbp_recursos").Width
+            Assert.Equal(v.Control(Of TabPage)("t_tbp_recursos").Width, l_dgv_textos.Columns.Cast(Of DataGridViewColumn).Sum(Function(c) c.Width))
         End Using
     End Sub
 
@@ -43,6 +47,11 @@ Public Class Trabajos
     Public Sub Comparar_AgregaComoNuevosLosTextosDeLaBaseQueFaltan()
         Dim l_str_cliente As String = Ventana.CrearPaquete(1)
         Using v As New Ventana()
+            ' With the package dialog cancelled it asks for the package.
+            v.Comparar("", 1)
+            Assert.StartsWith("Debe seleccionar el archivo origen", v.Control(Of TextBox)("txt_mensaje").Text)
+            ' Each compare uses the base just downloaded.
+            v.Comparar(l_str_cliente, 1)
             v.Comparar(l_str_cliente, 2)
             Assert.Equal({"asunto_bienvenida|no", "lbl_ayuda|si", "lbl_bienvenida|no", "lbl_salir|no"}, v.Filas("grd_res", "recurso", "nuevos"))
             Assert.True(Directory.Exists(Path.Combine(Path.GetDirectoryName(l_str_cliente), "Temporal", "Rbase", "App_GlobalResources")))
@@ -86,6 +95,8 @@ Public Class Trabajos
             Dim l_str_imagenes As String = v.Campo("a_str_pathRecursosLocales") & "\images\"
             Dim l_byt_logo As Byte() = File.ReadAllBytes(l_str_imagenes & "logo.jpg")
             v.Responder(l_str_jpg, "OK")
+            ' A click on the column's header chooses nothing.
+            v.Llamar("t_dgv_imagenes_CellClick", v.Control(Of DataGridView)("t_dgv_imagenes"), New DataGridViewCellEventArgs(3, -1))
             v.Llamar("t_dgv_imagenes_CellClick", v.Control(Of DataGridView)("t_dgv_imagenes"), New DataGridViewCellEventArgs(3, v.Fila("t_dgv_imagenes", "img_loginFondo")))
             v.Llamar("t_dgv_imagenes_CellClick", v.Control(Of DataGridView)("t_dgv_imagenes"), New DataGridViewCellEventArgs(3, v.Fila("t_dgv_imagenes", "img_logo")))
             Assert.Equal(File.ReadAllBytes(l_str_jpg), File.ReadAllBytes(l_str_imagenes & "login_fondo.jpg"))
@@ -100,6 +111,7 @@ Public Class Trabajos
         Using v As New Ventana()
             v.Listar(Ventana.CrearPaquete(1))
             v.Responder(l_str_htm)
+            v.Llamar("t_dgv_plantillas_CellClick", v.Control(Of DataGridView)("t_dgv_plantillas"), New DataGridViewCellEventArgs(3, -1))
             v.Llamar("t_dgv_plantillas_CellClick", v.Control(Of DataGridView)("t_dgv_plantillas"), New DataGridViewCellEventArgs(3, 0))
             Assert.Equal("<p>Hola</p>", File.ReadAllText(v.Campo("a_str_pathRecursosLocales") & "\plantillas\email\bienvenida.htm"))
         End Using
