@@ -32,7 +32,7 @@ Public Class frmPrincipal
     Private nColumnaBusqueda As Int32 = 0
 #End Region
 
-#Region "Session 01    Preparación    s_seleccionarNuevoHtml"
+#Region "Preparación    s_seleccionarNuevoHtml"
     ''' <summary>
     ''' This copies a new .htm into Rcliente\plantillas\email and registers it. An existing name is
     ''' refused; replacing a file goes through the grid instead.
@@ -65,7 +65,7 @@ Public Class frmPrincipal
     End Sub
 #End Region
 
-#Region "Session 01    Preparación    s_extraeTemporales"
+#Region "Preparación    s_extraeTemporales"
     ''' <summary>
     ''' The destination is the package's folder plus "\Temporal\" plus the subfolder.
     ''' "C:\pk\App_GlobalResources.smr" with "Rcliente" gives "C:\pk\Temporal\Rcliente". Only
@@ -111,7 +111,7 @@ Public Class frmPrincipal
     End Sub
 #End Region
 
-#Region "Session 01    Preparación    s_validarProgramas"
+#Region "Preparación    s_validarProgramas"
     ''' <summary>
     ''' Both tools are looked up in the current directory, matching how commands are built later.
     ''' </summary>
@@ -131,7 +131,7 @@ Public Class frmPrincipal
     End Sub
 #End Region
 
-#Region "Session 02    Generar Diferencias(recursos)    s_eliminarArchivos"
+#Region "Generar Diferencias(recursos)    s_eliminarArchivos"
     Private Sub s_eliminarArchivos(ByVal p_str_carpeta As String)
         For Each l_str_archivo As String In My.Computer.FileSystem.GetFiles(p_str_carpeta, FileIO.SearchOption.SearchAllSubDirectories, "*.*")
             File.SetAttributes(l_str_archivo, FileAttributes.Normal)
@@ -140,7 +140,7 @@ Public Class frmPrincipal
     End Sub
 #End Region
 
-#Region "Session 02    Generar Diferencias(recursos)    s_crear_actualizaRecursos"
+#Region "Generar Diferencias(recursos)    s_crear_actualizaRecursos"
     Public Sub s_crear_actualizaRecursos()
         Dim l_str_archivoACompilar As String = ""
         Dim l_str_archivoLocal As String = ""
@@ -163,7 +163,7 @@ Public Class frmPrincipal
 
 #End Region
 
-#Region "Session 02    Generar Diferencias(recursos)    s_copiarPlantillas"
+#Region "Generar Diferencias(recursos)    s_copiarPlantillas"
     ''' <summary>
     ''' Order matters here. s_crear_actualizaRecursos has already rebuilt every non-image resx in
     ''' Rcompilar from the text table alone. That table holds only entries without a type, so the
@@ -192,7 +192,7 @@ Public Class frmPrincipal
 
 #End Region
 
-#Region "Session 02    Generar Diferencias(recursos)    s_creaResXaCompilar"
+#Region "Generar Diferencias(recursos)    s_creaResXaCompilar"
 
     ''' <summary>
     ''' "archivo" values keep a leading backslash ("\res_a.resx"), so the file name is cut the same
@@ -222,7 +222,7 @@ Public Class frmPrincipal
 
 #End Region
 
-#Region "Session 02    Generar Diferencias(recursos)    s_crearArchivosNuevos"
+#Region "Generar Diferencias(recursos)    s_crearArchivosNuevos"
     Public Sub s_crearArchivosNuevos(ByVal p_str_archivo As String)
         Dim l_bln_finalizado As Boolean = False
         Dim l_dvw_recursos As DataView = New DataView(Me.a_dtt_recursosTexto, "archivo = '" & p_str_archivo & "'", "", DataViewRowState.CurrentRows)
@@ -235,7 +235,7 @@ Public Class frmPrincipal
 
 #End Region
 
-#Region "Session 02    Generar Diferencias(recursos)    s_editarArchivosViejos"
+#Region "Generar Diferencias(recursos)    s_editarArchivosViejos"
     Sub s_editarArchivosViejos(ByVal archivo As String, ByVal t_archivoViejos As String, ByVal t_str_arcActual As String)
         Dim l_rsr_actualizadoArchivo As Resources.ResXResourceWriter = New Resources.ResXResourceWriter(archivo)
         Dim l_int_numeroFila As Integer
@@ -361,7 +361,7 @@ Public Class frmPrincipal
         End Using
     End Sub
 
-#Region "Session 03     Descarga de SMR    s_leerRecursos"
+#Region "Descarga de SMR    s_enlazarRecursos"
 
     Private Sub s_enlazarRecursos(ByVal p_str_archivo As String)
         Dim l_str_archivoLocal As String = Me.a_str_pathRecursosLocales & "App_GlobalResources\" & p_str_archivo.Remove(0, p_str_archivo.LastIndexOf("\"))
@@ -436,7 +436,7 @@ Public Class frmPrincipal
 
 #End Region
 
-#Region "Session 04    Proceso    s_generarEnsamblados"
+#Region "Proceso    s_generarEnsamblados"
     Public Sub s_generarEnsamblados()
         Dim l_str_instruccion As String
         ' The output folder sits beside Temporal. "C:\pk\Temporal\Rcompilar" gives "C:\pk\Recursos
@@ -457,7 +457,7 @@ Public Class frmPrincipal
     End Sub
 #End Region
 
-#Region "Session 04    Proceso    s_crearSRM"
+#Region "Proceso    s_crearSRM"
     ''' <summary>
     ''' This must run after s_generarEnsamblados, which deletes the whole output folder. The three
     ''' "a" calls append the Rcompilar source folders to one archive. -ep1 stores paths without the
@@ -608,7 +608,7 @@ Public Class frmPrincipal
 
     End Sub
 
-#Region "Session 02    Generar Diferencias(recursos)    s_listarTodos"
+#Region "Generar Diferencias(recursos)    s_listarTodos"
     Public Sub s_listarTodos()
         Me.a_dtt_recursosTexto.Clear()
         Me.a_dtt_recursosImagenes.Clear()
@@ -646,7 +646,7 @@ Public Class frmPrincipal
     End Sub
 #End Region
 
-#Region "Session 02    Generar Diferencias(recursos)    s_seleccionarSMR"
+#Region "Generar Diferencias(recursos)    s_seleccionarSMR"
 
     ''' <summary>
     ''' The same package is extracted twice. Rcliente is the copy that is listed and edited, and
