@@ -143,12 +143,11 @@ Public Class frmPrincipal
 #Region "Generar Diferencias(recursos)    s_crear_actualizaRecursos"
     Public Sub s_crear_actualizaRecursos()
         Dim l_str_archivoACompilar As String = ""
-        Dim l_str_archivoLocal As String = ""
 
         For Each l_str_archivo As String In My.Computer.FileSystem.GetFiles(Me.a_str_pathRecursosLocales & "\App_GlobalResources")
             l_str_archivo = l_str_archivo.Replace("/", "\")
             If l_str_archivo.EndsWith("resx") Then
-                txt_mensaje.Text = "Leyendo Archivo" & l_str_archivo.ToString
+                txt_mensaje.Text = "Leyendo Archivo" & l_str_archivo
                 Me.Refresh()
                 ' "C:\x\Rcliente\App_GlobalResources\res_a.resx" maps to
                 ' "<Rcompilar>\App_GlobalResources\res_a.resx". This requires
@@ -200,7 +199,6 @@ Public Class frmPrincipal
     ''' overwritten with only the text rows for that file. The writer emits the file on Close.
     ''' </summary>
     Public Sub s_creaResXaCompilar(ByVal p_str_archivo As String)
-        Dim l_bln_finalizado As Boolean = False
         Dim l_str_nombreArchivo As String = p_str_archivo.Substring(p_str_archivo.LastIndexOf("\"), p_str_archivo.Length - p_str_archivo.LastIndexOf("\"))
         Dim l_dvw_recursos As New DataView(Me.a_dtt_recursosTexto, "archivo='" & l_str_nombreArchivo & "'", "", DataViewRowState.CurrentRows)
         ' The read-only flag is cleared so the writer can overwrite. A missing target file makes
@@ -224,9 +222,8 @@ Public Class frmPrincipal
 
 #Region "Generar Diferencias(recursos)    s_crearArchivosNuevos"
     Public Sub s_crearArchivosNuevos(ByVal p_str_archivo As String)
-        Dim l_bln_finalizado As Boolean = False
         Dim l_dvw_recursos As DataView = New DataView(Me.a_dtt_recursosTexto, "archivo = '" & p_str_archivo & "'", "", DataViewRowState.CurrentRows)
-        Dim l_rsr_actualizadoArchivo As Resources.ResXResourceWriter = New Resources.ResXResourceWriter(Me.a_str_pathRecursosLocales & p_str_archivo.ToString)
+        Dim l_rsr_actualizadoArchivo As Resources.ResXResourceWriter = New Resources.ResXResourceWriter(Me.a_str_pathRecursosLocales & p_str_archivo)
         For Each l_rowRecurso As DataRow In l_dvw_recursos.ToTable.Rows
             l_rsr_actualizadoArchivo.AddResource(l_rowRecurso("recurso"), l_rowRecurso("descripcion"))
         Next
@@ -364,7 +361,6 @@ Public Class frmPrincipal
 #Region "Descarga de SMR    s_enlazarRecursos"
 
     Private Sub s_enlazarRecursos(ByVal p_str_archivo As String)
-        Dim l_str_archivoLocal As String = Me.a_str_pathRecursosLocales & "App_GlobalResources\" & p_str_archivo.Remove(0, p_str_archivo.LastIndexOf("\"))
         Dim l_dts_recurso As DataSet = New DataSet
         Me.s_leerXml(l_dts_recurso, p_str_archivo)
         Dim l_str_nombreArchivo As String = p_str_archivo.Remove(0, p_str_archivo.LastIndexOf("\"))
@@ -619,7 +615,7 @@ Public Class frmPrincipal
         For Each l_str_Archivo As String In My.Computer.FileSystem.GetFiles(Me.a_str_pathRecursosLocales & "\App_GlobalResources")
             l_str_Archivo = l_str_Archivo.Replace("/", "\")
             If l_str_Archivo.EndsWith("resx") Then
-                txt_mensaje.AppendText(vbCrLf & l_str_Archivo.ToString & " " & Now.ToLongTimeString)
+                txt_mensaje.AppendText(vbCrLf & l_str_Archivo & " " & Now.ToLongTimeString)
                 ' The loop runs on the UI thread, so Refresh is what repaints progress between
                 ' files.
                 txt_mensaje.Focus()
@@ -692,7 +688,7 @@ Public Class frmPrincipal
             For Each l_str_archivo As String In My.Computer.FileSystem.GetFiles(Me.a_str_pathRecursosLocales & "\App_GlobalResources")
                 l_str_archivo = l_str_archivo.Replace("/", "\")
                 If l_str_archivo.EndsWith("resx") Then
-                    txt_mensaje.Text = txt_mensaje.Text & vbCrLf & l_str_archivo.ToString & " " & Now.ToLongTimeString
+                    txt_mensaje.Text = txt_mensaje.Text & vbCrLf & l_str_archivo & " " & Now.ToLongTimeString
                     Me.Refresh()
                     Me.s_enlazarRecursos(l_str_archivo)
                     ' Client rows must be loaded before the differences, which only add base keys
@@ -868,10 +864,7 @@ Public Class frmPrincipal
     ''' Column 3 is "existe". The template is replaced in Rcliente only.
     ''' </summary>
     Private Sub t_dgv_plantillas_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles t_dgv_plantillas.CellClick
-        Dim l_dtt_tablaOrigen As DataTable = CType(t_dgv_plantillas.DataSource, DataTable)
         Dim l_ofd_selectorImagen As New OpenFileDialog
-        Dim l_fdb_selectorArchivoHtm As New FolderBrowserDialog
-        Dim l_bln_archivoNuevo As Boolean = False
         Dim l_str_rutaOrigen As String = ""
         If e.ColumnIndex = 3 AndAlso e.RowIndex >= 0 Then
             l_str_rutaOrigen = Me.t_dgv_plantillas.Rows(e.RowIndex).Cells.Item("descripcion").Value.ToString
@@ -890,9 +883,6 @@ Public Class frmPrincipal
     ''' Only images whose path contains "login" may be replaced, and only with a .jpg file.
     ''' </summary>
     Private Sub t_dgv_imagenes_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles t_dgv_imagenes.CellClick
-        Dim l_dtt_tablaOrigen As DataTable = CType(t_dgv_imagenes.DataSource, DataTable)
-        Dim l_bln_archivoNuevo As Boolean = False
-        Dim l_fdb_selectorArchivoImagen As New FolderBrowserDialog
         Dim l_str_rutaDescripcion As String
         If e.ColumnIndex = 3 AndAlso e.RowIndex >= 0 Then
             l_str_rutaDescripcion = Me.t_dgv_imagenes.Rows(e.RowIndex).Cells.Item("descripcion").Value.ToString
@@ -1023,7 +1013,6 @@ Public Class frmPrincipal
         Dim ldgv_row As DataGridViewRow
         Dim ldgv_cell As DataGridViewCell
 
-        Dim l_str_error As String = ""
         For l_int_numFila As Int32 = Me.nFilaBusqueda To Me.grd_res.Rows.Count - 1
             ldgv_row = Me.grd_res.Rows.Item(Me.nFilaBusqueda)
             For l_int_numColumna As Int32 = Me.nColumnaBusqueda To ldgv_row.Cells.Count - 1
