@@ -175,16 +175,16 @@ Public Class frmPrincipal
             f_str_rutaArchivoNuevo(ll_row("descripcion"), Me.a_str_pathRecursosLocales & ll_row("descripcion").ToString.Substring(2, ll_row("descripcion").ToString.Length - 2), True)
         Next
         For Each ll_row As DataRow In Me.a_dtt_recursosPlantillas.Rows
-            Dim l_ds_recursoImagen As New DataSet
+            Dim l_ds_recursoPlantilla As New DataSet
             Dim l_str_archivoActualizado As String = Me.a_str_pathRecursosLocales & ll_row("descripcion").ToString.Substring(2, ll_row("descripcion").ToString.Length - 2)
             Dim l_str_archivoRecursos As String = Me.a_str_pathRecursosDestino & "\App_GlobalResources" & ll_row("archivo")
-            Me.s_leerXml(l_ds_recursoImagen, l_str_archivoRecursos)
-            Dim NewRow As DataRow = l_ds_recursoImagen.Tables("data").NewRow()
-            NewRow("name") = ll_row("recurso")
-            NewRow("value") = ll_row("descripcion") & ";System.String, mscorlib, Version=2.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089;utf-8"
-            NewRow("type") = "System.Resources.ResXFileRef, System.Windows.Forms"
-            l_ds_recursoImagen.Tables("data").Rows.Add(NewRow)
-            l_ds_recursoImagen.WriteXml(l_str_archivoRecursos)
+            Me.s_leerXml(l_ds_recursoPlantilla, l_str_archivoRecursos)
+            Dim l_row_nuevaFila As DataRow = l_ds_recursoPlantilla.Tables("data").NewRow()
+            l_row_nuevaFila("name") = ll_row("recurso")
+            l_row_nuevaFila("value") = ll_row("descripcion") & ";System.String, mscorlib, Version=2.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089;utf-8"
+            l_row_nuevaFila("type") = "System.Resources.ResXFileRef, System.Windows.Forms"
+            l_ds_recursoPlantilla.Tables("data").Rows.Add(l_row_nuevaFila)
+            l_ds_recursoPlantilla.WriteXml(l_str_archivoRecursos)
             f_str_rutaArchivoNuevo(ll_row("descripcion"), l_str_archivoActualizado, True)
         Next
     End Sub
@@ -499,11 +499,11 @@ Public Class frmPrincipal
 #End Region
 
     Private Function f_bol_existe_Archivo(ByVal p_str_ruta As String) As Boolean
-        Dim p_str_rutaTemporal As String
+        Dim l_str_rutaTemporal As String
         Dim l_bol_existe As Boolean = False
-        p_str_rutaTemporal = Me.a_str_pathRecursosLocales & p_str_ruta.Split(";")(0).Substring(2, p_str_ruta.Split(";")(0).Length - 2)
+        l_str_rutaTemporal = Me.a_str_pathRecursosLocales & p_str_ruta.Split(";")(0).Substring(2, p_str_ruta.Split(";")(0).Length - 2)
         If p_str_ruta.Split(";").Length > 0 Then
-            Return File.Exists(p_str_rutaTemporal)
+            Return File.Exists(l_str_rutaTemporal)
         Else
             Return l_bol_existe
         End If
@@ -527,18 +527,18 @@ Public Class frmPrincipal
     ''' cannot be found is also listed as missing, which keeps Generate disabled.
     ''' </summary>
     Private Sub f_str_ruta(ByVal p_str_ruta As String)
-        Dim p_str_rutaTemporal As String
+        Dim l_str_rutaTemporal As String
         Dim l_str_carpetaBase As String = Me.a_str_pathRecursosLocales
         ' The leading ".." is removed. "..\images\a.jpg;..." becomes "<Rcliente>\images\a.jpg",
         ' where the listing and Generate read it.
-        p_str_rutaTemporal = l_str_carpetaBase & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\"))
-        If Not Me.f_bol_dentroDeCarpeta(l_str_carpetaBase, p_str_rutaTemporal) OrElse _
+        l_str_rutaTemporal = l_str_carpetaBase & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\"))
+        If Not Me.f_bol_dentroDeCarpeta(l_str_carpetaBase, l_str_rutaTemporal) OrElse _
             (Me.a_str_pathRecursosCompletos <> "" AndAlso Not Me.f_bol_dentroDeCarpeta(Me.a_str_pathRecursosCompletos, Me.a_str_pathRecursosCompletos & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\")))) Then
             Me.a_str_archivosFaltantes = Me.a_str_archivosFaltantes & p_str_ruta.Split(";")(0) & vbCrLf
             Return
         End If
         If File.Exists(p_str_ruta.Split(";")(0)) Then 'verifica si existe el archivo en actualizados
-            If Not File.Exists(p_str_rutaTemporal) Then 'lo copia a rutatemporal
+            If Not File.Exists(l_str_rutaTemporal) Then 'lo copia a rutatemporal
                 ' The folder is the path with its leading ".." dropped, cut before its last
                 ' backslash. For "..\images\a.jpg", LastIndexOf gives 9, and the stripped
                 ' "\images\a.jpg" cut to 9-2=7 characters gives "\images". The index is taken on
@@ -546,7 +546,7 @@ Public Class frmPrincipal
                 If Not Directory.Exists(Me.a_str_pathRecursosLocales & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\")).Substring(0, p_str_ruta.LastIndexOf("\") - 2)) Then
                     Directory.CreateDirectory(Me.a_str_pathRecursosLocales & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\")).Substring(0, p_str_ruta.LastIndexOf("\") - 2))
                 End If
-                File.Copy(p_str_ruta.Split(";")(0), p_str_rutaTemporal)
+                File.Copy(p_str_ruta.Split(";")(0), l_str_rutaTemporal)
             End If
         Else
             If Not File.Exists(Me.a_str_pathRecursosLocales & p_str_ruta.Split(";")(0).Remove(0, p_str_ruta.IndexOf("\"))) Then
@@ -864,15 +864,15 @@ Public Class frmPrincipal
     ''' Column 3 is "existe". The template is replaced in Rcliente only.
     ''' </summary>
     Private Sub t_dgv_plantillas_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles t_dgv_plantillas.CellClick
-        Dim l_ofd_selectorImagen As New OpenFileDialog
+        Dim l_ofd_selectorPlantilla As New OpenFileDialog
         Dim l_str_rutaOrigen As String = ""
         If e.ColumnIndex = 3 AndAlso e.RowIndex >= 0 Then
             l_str_rutaOrigen = Me.t_dgv_plantillas.Rows(e.RowIndex).Cells.Item("descripcion").Value.ToString
-            l_ofd_selectorImagen.InitialDirectory = Environment.CurrentDirectory
-            l_ofd_selectorImagen.Filter = "Plantillas HTM (*.htm)|*.htm"
-            l_ofd_selectorImagen.FilterIndex = 2
-            If l_ofd_selectorImagen.ShowDialog = Windows.Forms.DialogResult.OK Then
-                Me.f_str_rutaArchivoNuevo(l_str_rutaOrigen, l_ofd_selectorImagen.FileName)
+            l_ofd_selectorPlantilla.InitialDirectory = Environment.CurrentDirectory
+            l_ofd_selectorPlantilla.Filter = "Plantillas HTM (*.htm)|*.htm"
+            l_ofd_selectorPlantilla.FilterIndex = 2
+            If l_ofd_selectorPlantilla.ShowDialog = Windows.Forms.DialogResult.OK Then
+                Me.f_str_rutaArchivoNuevo(l_str_rutaOrigen, l_ofd_selectorPlantilla.FileName)
                 Me.t_dgv_plantillas.Rows(e.RowIndex).Cells("existe").Value = True
             End If
             Me.t_dgv_plantillas.Refresh()
