@@ -172,7 +172,7 @@ Public Class frmPrincipal
     Public Sub s_copiarPlantillas()
 
         For Each ll_row As DataRow In Me.a_dtt_recursosImagenes.Rows
-            f_str_rutaArchivoNuevo(ll_row("descripcion"), Me.a_str_pathRecursosLocales & ll_row("descripcion").ToString.Substring(2, ll_row("descripcion").ToString.Length - 2), True)
+            s_copiarArchivoNuevo(ll_row("descripcion"), Me.a_str_pathRecursosLocales & ll_row("descripcion").ToString.Substring(2, ll_row("descripcion").ToString.Length - 2), True)
         Next
         For Each ll_row As DataRow In Me.a_dtt_recursosPlantillas.Rows
             Dim l_ds_recursoPlantilla As New DataSet
@@ -185,7 +185,7 @@ Public Class frmPrincipal
             l_row_nuevaFila("type") = "System.Resources.ResXFileRef, System.Windows.Forms"
             l_ds_recursoPlantilla.Tables("data").Rows.Add(l_row_nuevaFila)
             l_ds_recursoPlantilla.WriteXml(l_str_archivoRecursos)
-            f_str_rutaArchivoNuevo(ll_row("descripcion"), l_str_archivoActualizado, True)
+            s_copiarArchivoNuevo(ll_row("descripcion"), l_str_archivoActualizado, True)
         Next
     End Sub
 
@@ -372,15 +372,15 @@ Public Class frmPrincipal
 
                     Dim l_row_nuevaFila As DataRow = Me.a_dtt_recursosImagenes.NewRow
                     l_row_nuevaFila("fila") = Me.a_dtt_recursosImagenes.Rows.Count + 1
-                    ' "existe" is computed before f_str_ruta may copy the file in. It therefore
-                    ' reports what the extracted client package itself contained.
+                    ' "existe" is computed before s_copiarArchivoRecurso may copy the file in. It
+                    ' therefore reports what the extracted client package itself contained.
                     l_row_nuevaFila("existe") = Me.f_bol_existe_Archivo(l_dtr_recurso("value").ToString)
                     l_row_nuevaFila("recurso") = l_dtr_recurso("name")
                     ' Only the path before the first ";" is kept.
                     ' "..\images\login.jpg;System.Drawing.Bitmap..." becomes
                     ' "..\images\login.jpg".
                     l_row_nuevaFila("descripcion") = l_dtr_recurso("value").ToString.Split(";")(0)
-                    f_str_ruta(l_dtr_recurso("value"))
+                    s_copiarArchivoRecurso(l_dtr_recurso("value"))
                     l_row_nuevaFila("archivo") = p_str_archivo.Remove(0, p_str_archivo.LastIndexOf("\"))
                     Me.a_dtt_recursosImagenes.Rows.Add(l_row_nuevaFila)
                 Next
@@ -401,7 +401,7 @@ Public Class frmPrincipal
                         ' A value without ";" carries no file reference, so no lookup or copy is
                         ' attempted and it counts as not existing.
                         If l_dtr_recurso("value").ToString.Split(";").Length > 1 Then
-                            f_str_ruta(l_dtr_recurso("value"))
+                            s_copiarArchivoRecurso(l_dtr_recurso("value"))
                             l_row_nuevaFila("existe") = Me.f_bol_existe_Archivo(l_dtr_recurso("value").ToString)
                         Else
                             l_row_nuevaFila("existe") = False
@@ -453,13 +453,13 @@ Public Class frmPrincipal
     End Sub
 #End Region
 
-#Region "Proceso    s_crearSRM"
+#Region "Proceso    s_crearSMR"
     ''' <summary>
     ''' This must run after s_generarEnsamblados, which deletes the whole output folder. The three
     ''' "a" calls append the Rcompilar source folders to one archive. -ep1 stores paths without the
     ''' Rcompilar prefix, so entries start at App_GlobalResources\, images\ and plantillas\.
     ''' </summary>
-    Public Sub s_crearSRM()
+    Public Sub s_crearSMR()
 
         Dim l_str_instruccion As String
         Dim l_str_rutaNueva As String = Me.a_str_pathRecursosLocales.Substring(0, Me.a_str_pathRecursosLocales.LastIndexOf("Temporal\")) & "Recursos Actualizados" & "\bin"
@@ -526,7 +526,7 @@ Public Class frmPrincipal
     ''' Everything else is copied into Rcliente from the working directory or from Rbase. Whatever
     ''' cannot be found is also listed as missing, which keeps Generate disabled.
     ''' </summary>
-    Private Sub f_str_ruta(ByVal p_str_ruta As String)
+    Private Sub s_copiarArchivoRecurso(ByVal p_str_ruta As String)
         Dim l_str_rutaTemporal As String
         Dim l_str_carpetaBase As String = Me.a_str_pathRecursosLocales
         ' The leading ".." is removed. "..\images\a.jpg;..." becomes "<Rcliente>\images\a.jpg",
@@ -567,8 +567,8 @@ Public Class frmPrincipal
     ''' This overload targets Rcliente. Rcompilar receives the file at Generate through
     ''' s_copiarPlantillas.
     ''' </summary>
-    Private Sub f_str_rutaArchivoNuevo(ByVal p_str_ruta As String, ByVal p_str_rutaArchivo As String)
-        Me.f_str_rutaArchivoNuevo(p_str_ruta, p_str_rutaArchivo, False)
+    Private Sub s_copiarArchivoNuevo(ByVal p_str_ruta As String, ByVal p_str_rutaArchivo As String)
+        Me.s_copiarArchivoNuevo(p_str_ruta, p_str_rutaArchivo, False)
     End Sub
 
     ''' <summary>
@@ -577,7 +577,7 @@ Public Class frmPrincipal
     ''' "&lt;root&gt;\plantillas\email\a.htm". The copy throws IOException when the result lands
     ''' outside that root.
     ''' </summary>
-    Private Sub f_str_rutaArchivoNuevo(ByVal p_str_ruta As String, ByVal p_str_rutaArchivo As String, ByVal p_bln_compilar As Boolean)
+    Private Sub s_copiarArchivoNuevo(ByVal p_str_ruta As String, ByVal p_str_rutaArchivo As String, ByVal p_bln_compilar As Boolean)
         Dim l_str_directorioTemporal As String
         Dim l_str_pathTemporal As String
         If p_bln_compilar Then
@@ -872,7 +872,7 @@ Public Class frmPrincipal
             l_ofd_selectorPlantilla.Filter = "Plantillas HTM (*.htm)|*.htm"
             l_ofd_selectorPlantilla.FilterIndex = 2
             If l_ofd_selectorPlantilla.ShowDialog = Windows.Forms.DialogResult.OK Then
-                Me.f_str_rutaArchivoNuevo(l_str_rutaOrigen, l_ofd_selectorPlantilla.FileName)
+                Me.s_copiarArchivoNuevo(l_str_rutaOrigen, l_ofd_selectorPlantilla.FileName)
                 Me.t_dgv_plantillas.Rows(e.RowIndex).Cells("existe").Value = True
             End If
             Me.t_dgv_plantillas.Refresh()
@@ -892,7 +892,7 @@ Public Class frmPrincipal
                 l_ofd_selectorImagen.Filter = "Image Files (*.jpg)|*.jpg"
                 l_ofd_selectorImagen.FilterIndex = 2
                 If l_ofd_selectorImagen.ShowDialog = Windows.Forms.DialogResult.OK Then
-                    f_str_rutaArchivoNuevo(l_str_rutaDescripcion, l_ofd_selectorImagen.FileName)
+                    s_copiarArchivoNuevo(l_str_rutaDescripcion, l_ofd_selectorImagen.FileName)
                     Me.t_dgv_imagenes.Rows(e.RowIndex).Cells("existe").Value = True
                 End If
                 Me.t_dgv_imagenes.Refresh()
@@ -907,7 +907,7 @@ Public Class frmPrincipal
     ''' On "yes" the chosen client package is compared against the download. On "no" the downloaded
     ''' base package itself is extracted as the client.
     ''' </summary>
-    Private Sub btn_generar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_descargar.Click
+    Private Sub btn_descargar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_descargar.Click
         If Me.cmb_version.SelectedItem <> "" Then
             Dim l_str_archivoSMR As String = Me.f_str_descargaSMRBase()
             If l_str_archivoSMR <> "" Then
@@ -961,7 +961,7 @@ Public Class frmPrincipal
             Me.s_crear_actualizaRecursos()
             Me.s_copiarPlantillas()
             Me.s_generarEnsamblados()
-            Me.s_crearSRM()
+            Me.s_crearSMR()
             If Me.a_str_mensajeError = "" Then
                 txt_mensaje.ForeColor = Color.Blue
                 txt_mensaje.Text = "Proceso completado en " & Me.a_str_pathDLLs

@@ -102,10 +102,10 @@ Public Class Reglas
         Using v As New Ventana()
             v.Listar(Ventana.CrearPaquete(1))
             Dim l_str_temporal As String = v.Campo("a_str_pathRecursosLocales") & "\.."
-            Dim l_exc As TargetInvocationException = Assert.Throws(Of TargetInvocationException)(Sub() v.Llamar("f_str_rutaArchivoNuevo", "..\..\fuera.htm", l_str_htm))
+            Dim l_exc As TargetInvocationException = Assert.Throws(Of TargetInvocationException)(Sub() v.Llamar("s_copiarArchivoNuevo", "..\..\fuera.htm", l_str_htm))
             Assert.IsType(Of IOException)(l_exc.InnerException)
             Assert.False(File.Exists(l_str_temporal & "\fuera.htm"))
-            v.Llamar("f_str_ruta", "..\..\fuera.jpg;System.Drawing.Bitmap")
+            v.Llamar("s_copiarArchivoRecurso", "..\..\fuera.jpg;System.Drawing.Bitmap")
             Assert.Equal("..\..\fuera.jpg" & vbCrLf, v.Campo("a_str_archivosFaltantes"))
         End Using
     End Sub
