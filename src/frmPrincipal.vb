@@ -943,7 +943,7 @@ Public Class frmPrincipal
     ''' <summary>
     ''' The tables must exist before any listing binds the grids.
     ''' </summary>
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frmPrincipal_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.Text = Me.m_str_tituloAplicacion
         Me.s_validarProgramas()
         Me.s_crearDataTables()
